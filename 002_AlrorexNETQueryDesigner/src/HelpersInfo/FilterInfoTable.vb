@@ -1,0 +1,6 @@
+Imports System.ComponentModel
+Namespace HelpersInfo
+Partial Class FilterInfoTable
+
+End Class
+End Namespace

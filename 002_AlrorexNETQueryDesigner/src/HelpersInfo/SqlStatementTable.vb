@@ -1,0 +1,6 @@
+Imports System.ComponentModel
+Namespace HelpersInfo
+Partial Class SqlStatementTable
+
+End Class
+End Namespace
