@@ -36,15 +36,15 @@ End Class
 Public Structure iniConnect
     Private oFolder As String
 
-    Public ReadOnly Property NewIni(Optional ByVal parDataPath As String = "") As Ini
+    Public ReadOnly Property NewIni(Optional ByVal parDataPath As String = "") As REINVENT.ini.V4.IniFile.Ini
         Get
             ' Nothing and "" both compare equal to "" in Visual Basic, so either one selects the
             ' per-user Reinvent folder. A given folder should not end in a backslash: "C:\App"
             ' gives "C:\App\Settings.ini".
             If parDataPath <> "" Then
-                Return New Ini(parDataPath + "\Settings.ini")
+                Return New REINVENT.ini.V4.IniFile.Ini(parDataPath + "\Settings.ini")
             Else
-                Return New Ini(System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\Reinvent\Settings.ini")
+                Return New REINVENT.ini.V4.IniFile.Ini(System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\Reinvent\Settings.ini")
             End If
         End Get
     End Property
