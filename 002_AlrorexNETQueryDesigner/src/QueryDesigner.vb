@@ -591,7 +591,7 @@ Public Class QueryDesigner
                     If _param.Length > 1 Then
                         If _param(1).ToString = "Where" Then
                             If sql_W.Length > 4 Then
-                                sql_W.Append(", ")
+                                sql_W.Append(" AND ")
                             End If
                             ' For example, "100;Where;[Orders].[Total] > {0}" yields
                             ' "[Orders].[Total] > 100".

@@ -34,13 +34,16 @@ Public Class QueryList
         Me.Close()
     End Sub
 
-    Public Sub GridView1_DoubleClick(sender As Object, e As System.EventArgs)
+    Public Sub GridView1_DoubleClick(sender As Object, e As System.EventArgs) Handles GridView1.DoubleClick
         Dim _Row As DataRow = Helpers.CurrentRow.GetCurrentRow(Me.GridView1)
         If _Row Is Nothing Then Exit Sub
-
+        m_connstring = _Row("Connectionstring").ToString
+        m_query = _Row("Query").ToString
+        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.Close()
     End Sub
 
-    Private Sub GridView1_KeyUp(sender As System.Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub GridView1_KeyUp(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles GridView1.KeyUp
         If e.KeyCode = Keys.Delete Then
             Try
                 ' Cancel leaves both the dataset and the file unchanged.

@@ -43,7 +43,7 @@ Public Class Fieldfactory
 
     Public Function GetFieldByIndex(parIndex As Integer) As Object Implements IQuery.GetFieldByIndex
 
-        Fieldname = fields(parIndex).Fieldname
+        Fieldname = Me(parIndex)(0)
 
         Return String.Format("{0}", Fieldname)
 
@@ -51,10 +51,10 @@ Public Class Fieldfactory
 
     Public Function GetFieldCompleteByIndex(parIndex As Integer) As String Implements IQuery.GetFieldCompleteByIndex
 
-        Fieldname = fields(parIndex).Fieldname
-        Aliasname = fields(parIndex).Aliasname
+        Fieldname = Me(parIndex)(0)
+        Aliasname = Me(parIndex)(1)
 
-        Return String.Format("{0} AS {2}", Tablename, Fieldname, Aliasname)
+        Return String.Format("{1} AS {2}", Tablename, Fieldname, Aliasname)
 
     End Function
 
