@@ -202,6 +202,7 @@ Public Class QueryDesigner
                         If Not Additional.GetJoin.ToString = "" Then
                             Atemp.Append(Additional.GetJoin)
                         Else
+                            m_Tables.Remove(dragNodeDataTable)
                             Exit Sub
                         End If
                     End If
@@ -999,6 +1000,7 @@ Public Class QueryDesigner
                                     If Not Additional.GetJoin.ToString = "" Then
                                         Atemp.Append(Additional.GetJoin)
                                     Else
+                                        m_Tables.Remove(nodeTable)
                                         Exit Sub
                                     End If
                                 End If

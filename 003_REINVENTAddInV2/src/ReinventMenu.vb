@@ -15,7 +15,7 @@ Public Class ReinventMenu
     Private Sub ReinventMenu_Load(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonUIEventArgs) Handles MyBase.[Load]
         ' Group2 holds the Open query button, so stored queries stay hidden unless this is the
         ' full version.
-        If Not FullVersion Then
+        If Not IsFullVersion Then
             Group2.Visible = False
         End If
     End Sub

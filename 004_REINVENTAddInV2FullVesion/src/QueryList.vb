@@ -56,6 +56,8 @@ Public Class QueryList
                     ' The file is rewritten at once, so closing the dialog does not bring the
                     ' query back.
                     m_Dataset.WriteXml(m_FilePath)
+                    ' ReadXml adds rows, so the dataset is emptied before it is read back.
+                    m_Dataset.Clear()
                     m_Dataset.ReadXml(m_FilePath)
                 End If
             Catch ex As Exception

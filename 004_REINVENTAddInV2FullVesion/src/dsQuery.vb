@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The stored queries of Data.xml: table dtQuery with Id, QueryName, and the query's
-''' Connectionstring and Query (its SQL). Id is the key, so reading the file again updates rows.
+''' Connectionstring and Query (its SQL).
 ''' </summary>
 Partial Public Class dsQuery
     Inherits DataSet
@@ -21,7 +21,6 @@ Partial Public Class dsQuery
             Columns.Add("QueryName", GetType(String))
             Columns.Add("Connectionstring", GetType(String))
             Columns.Add("Query", GetType(String))
-            PrimaryKey = New DataColumn() {Columns("Id")}
         End Sub
 
         Public Sub RemovedtQueryRow(ByVal row As DataRow)
