@@ -315,17 +315,13 @@ Namespace DevExpress.XtraGrid.Columns
 
     ''' <summary>A column of a grid view: the data field it shows and how.</summary>
     Public Class GridColumn
+        Inherits DevExpress.Utils.ColumnBase
         Private m_Caption As String = ""
-        Private m_FieldName As String = ""
-        Private m_Name As String = ""
-        Private m_Visible As Boolean
-        Private m_VisibleIndex As Integer = -1
-        Private m_Width As Integer = 75
         Private m_ColumnEdit As RepositoryItem
 
         Friend View As ColumnView
 
-        Private Sub Changed()
+        Protected Overrides Sub Changed()
             If View IsNot Nothing Then View.ColumnsChanged()
         End Sub
 
@@ -335,54 +331,6 @@ Namespace DevExpress.XtraGrid.Columns
             End Get
             Set(ByVal value As String)
                 m_Caption = value : Changed()
-            End Set
-        End Property
-
-        Public Property FieldName As String
-            Get
-                Return m_FieldName
-            End Get
-            Set(ByVal value As String)
-                m_FieldName = value : Changed()
-            End Set
-        End Property
-
-        Public Property Name As String
-            Get
-                Return m_Name
-            End Get
-            Set(ByVal value As String)
-                m_Name = value : Changed()
-            End Set
-        End Property
-
-        Public Property Visible As Boolean
-            Get
-                Return m_Visible
-            End Get
-            Set(ByVal value As Boolean)
-                m_Visible = value : Changed()
-            End Set
-        End Property
-
-        ''' <summary>Position among the shown columns; setting it to 0 or more also makes the column visible.</summary>
-        Public Property VisibleIndex As Integer
-            Get
-                Return m_VisibleIndex
-            End Get
-            Set(ByVal value As Integer)
-                m_VisibleIndex = value
-                m_Visible = value >= 0
-                Changed()
-            End Set
-        End Property
-
-        Public Property Width As Integer
-            Get
-                Return m_Width
-            End Get
-            Set(ByVal value As Integer)
-                m_Width = value : Changed()
             End Set
         End Property
 
@@ -397,7 +345,7 @@ Namespace DevExpress.XtraGrid.Columns
         End Property
 
         Friend Function GetCaption() As String
-            Return If(String.IsNullOrEmpty(m_Caption), m_FieldName, m_Caption)
+            Return If(String.IsNullOrEmpty(m_Caption), FieldName, m_Caption)
         End Function
     End Class
 

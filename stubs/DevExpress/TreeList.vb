@@ -579,62 +579,15 @@ Namespace DevExpress.XtraTreeList.Columns
 
     ''' <summary>A column of a TreeList; node values are read and written by its FieldName.</summary>
     Public Class TreeListColumn
-        Private m_Visible As Boolean
-        Private m_VisibleIndex As Integer = -1
-        Private m_Width As Integer = 75
-        Private m_FieldName As String = ""
-        Private m_Name As String = ""
+        Inherits DevExpress.Utils.ColumnBase
 
         Friend Owner As TreeList
 
-        Private Sub Changed()
+        Protected Overrides Sub Changed()
             If Owner IsNot Nothing Then Owner.RefreshNodes()
         End Sub
 
         Public Property Caption As String = ""
-        Public Property FieldName As String
-            Get
-                Return m_FieldName
-            End Get
-            Set(ByVal value As String)
-                m_FieldName = value : Changed()
-            End Set
-        End Property
-        Public Property Name As String
-            Get
-                Return m_Name
-            End Get
-            Set(ByVal value As String)
-                m_Name = value : Changed()
-            End Set
-        End Property
-        Public Property Visible As Boolean
-            Get
-                Return m_Visible
-            End Get
-            Set(ByVal value As Boolean)
-                m_Visible = value : Changed()
-            End Set
-        End Property
-        ''' <summary>Position among the shown columns; 0 or more also makes the column visible.</summary>
-        Public Property VisibleIndex As Integer
-            Get
-                Return m_VisibleIndex
-            End Get
-            Set(ByVal value As Integer)
-                m_VisibleIndex = value
-                m_Visible = value >= 0
-                Changed()
-            End Set
-        End Property
-        Public Property Width As Integer
-            Get
-                Return m_Width
-            End Get
-            Set(ByVal value As Integer)
-                m_Width = value : Changed()
-            End Set
-        End Property
         Public Property MinWidth As Integer = 20
         Public Property SortOrder As SortOrder = SortOrder.None
         Public Property ToolTip As String = ""
@@ -646,7 +599,7 @@ Namespace DevExpress.XtraTreeList.Columns
         ''' <summary>The key of the column's values in the nodes.</summary>
         Friend ReadOnly Property Key As String
             Get
-                Return If(String.IsNullOrEmpty(m_FieldName), m_Name, m_FieldName)
+                Return If(String.IsNullOrEmpty(FieldName), Name, FieldName)
             End Get
         End Property
     End Class

@@ -45,4 +45,64 @@ Namespace DevExpress.Utils
         Public Property ToolTipStyle As ToolTipStyle = ToolTipStyle.Default
     End Class
 
+    ''' <summary>What a grid column and a tree-list column share: the field they show and where.</summary>
+    Public MustInherit Class ColumnBase
+        Private m_FieldName As String = ""
+        Private m_Name As String = ""
+        Private m_Visible As Boolean
+        Private m_VisibleIndex As Integer = -1
+        Private m_Width As Integer = 75
+
+        ''' <summary>Shows a changed setting in the control that holds the column.</summary>
+        Protected MustOverride Sub Changed()
+
+        Public Property FieldName As String
+            Get
+                Return m_FieldName
+            End Get
+            Set(ByVal value As String)
+                m_FieldName = value : Changed()
+            End Set
+        End Property
+
+        Public Property Name As String
+            Get
+                Return m_Name
+            End Get
+            Set(ByVal value As String)
+                m_Name = value : Changed()
+            End Set
+        End Property
+
+        Public Property Visible As Boolean
+            Get
+                Return m_Visible
+            End Get
+            Set(ByVal value As Boolean)
+                m_Visible = value : Changed()
+            End Set
+        End Property
+
+        ''' <summary>Position among the shown columns; setting it to 0 or more also makes the column visible.</summary>
+        Public Property VisibleIndex As Integer
+            Get
+                Return m_VisibleIndex
+            End Get
+            Set(ByVal value As Integer)
+                m_VisibleIndex = value
+                m_Visible = value >= 0
+                Changed()
+            End Set
+        End Property
+
+        Public Property Width As Integer
+            Get
+                Return m_Width
+            End Get
+            Set(ByVal value As Integer)
+                m_Width = value : Changed()
+            End Set
+        End Property
+    End Class
+
 End Namespace
