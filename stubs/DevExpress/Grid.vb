@@ -350,7 +350,7 @@ Namespace DevExpress.XtraGrid.Columns
     End Class
 
     Public Class GridColumnCollection
-        Inherits System.Collections.ObjectModel.Collection(Of GridColumn)
+        Inherits DevExpress.Utils.ColumnCollectionBase(Of GridColumn)
 
         Private ReadOnly m_View As ColumnView
 
@@ -358,48 +358,11 @@ Namespace DevExpress.XtraGrid.Columns
             m_View = view
         End Sub
 
-        Public Sub AddRange(ByVal columns As GridColumn())
-            For Each c In columns
-                Add(c)
-            Next
+        Protected Overrides Sub SetOwner(ByVal item As GridColumn, ByVal attached As Boolean)
+            item.View = If(attached, m_View, Nothing)
         End Sub
 
-        ''' <summary>The column with this FieldName (or else this Name); Nothing when there is none.</summary>
-        Default Public Overloads ReadOnly Property Item(ByVal fieldName As String) As GridColumn
-            Get
-                For Each c In Me
-                    If String.Equals(c.FieldName, fieldName, StringComparison.OrdinalIgnoreCase) Then Return c
-                Next
-                For Each c In Me
-                    If String.Equals(c.Name, fieldName, StringComparison.OrdinalIgnoreCase) Then Return c
-                Next
-                Return Nothing
-            End Get
-        End Property
-
-        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As GridColumn)
-            MyBase.InsertItem(index, item)
-            item.View = m_View
-            m_View.ColumnsChanged()
-        End Sub
-
-        Protected Overrides Sub SetItem(ByVal index As Integer, ByVal item As GridColumn)
-            MyBase.SetItem(index, item)
-            item.View = m_View
-            m_View.ColumnsChanged()
-        End Sub
-
-        Protected Overrides Sub RemoveItem(ByVal index As Integer)
-            Me.Items(index).View = Nothing
-            MyBase.RemoveItem(index)
-            m_View.ColumnsChanged()
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            For Each c In Me.Items
-                c.View = Nothing
-            Next
-            MyBase.ClearItems()
+        Protected Overrides Sub Changed()
             m_View.ColumnsChanged()
         End Sub
     End Class

@@ -605,7 +605,7 @@ Namespace DevExpress.XtraTreeList.Columns
     End Class
 
     Public Class TreeListColumnCollection
-        Inherits System.Collections.ObjectModel.Collection(Of TreeListColumn)
+        Inherits DevExpress.Utils.ColumnCollectionBase(Of TreeListColumn)
 
         Private ReadOnly m_Owner As TreeList
 
@@ -613,48 +613,11 @@ Namespace DevExpress.XtraTreeList.Columns
             m_Owner = owner
         End Sub
 
-        Public Sub AddRange(ByVal columns As TreeListColumn())
-            For Each c In columns
-                Add(c)
-            Next
+        Protected Overrides Sub SetOwner(ByVal item As TreeListColumn, ByVal attached As Boolean)
+            item.Owner = If(attached, m_Owner, Nothing)
         End Sub
 
-        ''' <summary>The column with this FieldName (or else this Name); Nothing when there is none.</summary>
-        Default Public Overloads ReadOnly Property Item(ByVal fieldName As String) As TreeListColumn
-            Get
-                For Each c In Me
-                    If String.Equals(c.FieldName, fieldName, StringComparison.OrdinalIgnoreCase) Then Return c
-                Next
-                For Each c In Me
-                    If String.Equals(c.Name, fieldName, StringComparison.OrdinalIgnoreCase) Then Return c
-                Next
-                Return Nothing
-            End Get
-        End Property
-
-        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As TreeListColumn)
-            MyBase.InsertItem(index, item)
-            item.Owner = m_Owner
-            m_Owner.RefreshNodes()
-        End Sub
-
-        Protected Overrides Sub SetItem(ByVal index As Integer, ByVal item As TreeListColumn)
-            MyBase.SetItem(index, item)
-            item.Owner = m_Owner
-            m_Owner.RefreshNodes()
-        End Sub
-
-        Protected Overrides Sub RemoveItem(ByVal index As Integer)
-            Items(index).Owner = Nothing
-            MyBase.RemoveItem(index)
-            m_Owner.RefreshNodes()
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            For Each c In Items
-                c.Owner = Nothing
-            Next
-            MyBase.ClearItems()
+        Protected Overrides Sub Changed()
             m_Owner.RefreshNodes()
         End Sub
     End Class

@@ -105,4 +105,60 @@ Namespace DevExpress.Utils
         End Property
     End Class
 
+    ''' <summary>
+    ''' The columns of a grid view or a tree list: each column added knows the control that holds it,
+    ''' and every change is shown there.
+    ''' </summary>
+    Public MustInherit Class ColumnCollectionBase(Of T As ColumnBase)
+        Inherits System.Collections.ObjectModel.Collection(Of T)
+
+        Protected MustOverride Sub SetOwner(ByVal item As T, ByVal attached As Boolean)
+        Protected MustOverride Sub Changed()
+
+        Public Sub AddRange(ByVal columns As T())
+            For Each c In columns
+                Add(c)
+            Next
+        End Sub
+
+        ''' <summary>The column with this FieldName (or else this Name); Nothing when there is none.</summary>
+        Default Public Overloads ReadOnly Property Item(ByVal fieldName As String) As T
+            Get
+                For Each c In Me
+                    If String.Equals(c.FieldName, fieldName, StringComparison.OrdinalIgnoreCase) Then Return c
+                Next
+                For Each c In Me
+                    If String.Equals(c.Name, fieldName, StringComparison.OrdinalIgnoreCase) Then Return c
+                Next
+                Return Nothing
+            End Get
+        End Property
+
+        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As T)
+            MyBase.InsertItem(index, item)
+            SetOwner(item, True)
+            Changed()
+        End Sub
+
+        Protected Overrides Sub SetItem(ByVal index As Integer, ByVal item As T)
+            MyBase.SetItem(index, item)
+            SetOwner(item, True)
+            Changed()
+        End Sub
+
+        Protected Overrides Sub RemoveItem(ByVal index As Integer)
+            SetOwner(Items(index), False)
+            MyBase.RemoveItem(index)
+            Changed()
+        End Sub
+
+        Protected Overrides Sub ClearItems()
+            For Each c In Items
+                SetOwner(c, False)
+            Next
+            MyBase.ClearItems()
+            Changed()
+        End Sub
+    End Class
+
 End Namespace
