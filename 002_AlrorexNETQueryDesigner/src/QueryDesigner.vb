@@ -884,8 +884,8 @@ Public Class QueryDesigner
                         End If
 
                     Next
-                    CreateSQL()
                     TreeList2.DeleteNode(tln)
+                    CreateSQL()
                     TreeList1.Invalidate()
                 End If
             End If
@@ -1408,8 +1408,8 @@ Public Class QueryDesigner
 #Region "Clear all the data"
     Private Sub CmdNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdNew.Click
         ' Repeats until TreeList2 is empty. As in the Delete key handler, each table node is
-        ' unchecked, its relations are dropped, tbl and the SQL are rebuilt, and the node is
-        ' deleted.
+        ' unchecked, its relations are dropped, tbl is rebuilt, the node is deleted and the SQL
+        ' is rebuilt.
         While TreeList2.Nodes.Count <> 0
 
             For Each n As DevExpress.XtraTreeList.Nodes.TreeListNode In TreeList2.Nodes
@@ -1457,8 +1457,8 @@ Public Class QueryDesigner
                     End If
 
                 Next
-                CreateSQL()
                 TreeList2.DeleteNode(n)
+                CreateSQL()
                 TreeList1.Invalidate()
 
             Next

@@ -176,9 +176,11 @@ Public Class QueryDesignerTests
         CallPrivate(d, "TreeList2_KeyDown", d.TreeList2, New KeyEventArgs(Keys.Delete))
         Assert.Equal({"Facturen"}, Names(d.TreeList2.Nodes, "colObjectName"))
         Assert.Equal(0, CType(Field(d, "tbl"), DataTable).Rows.Count)
+        Assert.Equal(" SELECT  FROM Facturen", d.GetSql)
         Drop(d, "Klanten")
         d.CmdNew.PerformClick()
         Assert.Equal(0, d.TreeList2.Nodes.Count)
+        Assert.Equal(" SELECT ", d.GetSql)
     End Sub
 
     <Fact>
