@@ -35,7 +35,8 @@ Public Class ParameterEdit
                     drNewRow = m_dt.NewRow()
                     drNewRow.Item("colFieldname") = larPar(0).ToString
                     drNewRow.Item("colType") = larPar(1).ToString
-                    drNewRow.Item("colValue") = larPar(2).ToString
+                    ' An entry without a value part gets an empty value.
+                    drNewRow.Item("colValue") = If(larPar.Length > 2, larPar(2), "")
                     m_dt.Rows.Add(drNewRow)
                 End If
             Next

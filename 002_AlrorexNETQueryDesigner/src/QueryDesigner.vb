@@ -187,6 +187,7 @@ Public Class QueryDesigner
                             ' JOIN Orders ON OrderLines.OrderId = Orders.Id".
                             Atemp.Append("INNER JOIN " & m_DataRelations(v).ParentTable.TableName & " ON ")
                             For i = 0 To m_DataRelations(v).ParentColumns.Count - 1
+                                If i > 0 Then Atemp.Append(" AND ")
                                 Atemp.Append(m_DataRelations(v).ChildTable.TableName & "." & _
                                              m_DataRelations(v).ChildColumns(i).ColumnName & " = " & _
                                              m_DataRelations(v).ParentTable.TableName & "." & _
@@ -441,11 +442,12 @@ Public Class QueryDesigner
     Public Sub DeleteRows(ByVal view As DevExpress.XtraGrid.Views.Grid.GridView)
         view.BeginDataUpdate()
         ' SelectAll makes this delete every row, not only the user's selection. All handles are
-        ' collected before any row is deleted.
+        ' collected before any row is deleted, and the last row goes first so that no handle still
+        ' to come shifts.
         view.SelectAll()
         Dim selectedRows() As Integer = view.GetSelectedRows()
-        For Each rowHandle As Integer In selectedRows
-            view.DeleteRow(rowHandle)
+        For i = selectedRows.Length - 1 To 0 Step -1
+            view.DeleteRow(selectedRows(i))
         Next
         view.EndDataUpdate()
     End Sub
@@ -579,7 +581,8 @@ Public Class QueryDesigner
                 Dim _parameters() As String
 
                 ' Parameter text holds entries separated by "#", each written as
-                ' "value;kind;format". The value fills the format's {0}.
+                ' "value;kind;format". The value fills the format's {0}. An entry without a format
+                ' is skipped.
                 If tbl.Rows(v)("colParameter").ToString.Contains("#") Then
                     _parameters = Split(tbl.Rows(v)("colParameter").ToString, "#")
                 Else
@@ -587,9 +590,12 @@ Public Class QueryDesigner
                     _parameters(0) = tbl.Rows(v)("colParameter").ToString
                 End If
 
+                ' The column goes into SELECT once: through its Replace entry, or else through its
+                ' first Where entry.
+                Dim _listed As Boolean = tbl.Rows(v)("colParameter").ToString.Contains("Replace")
                 For i = 0 To _parameters.Length - 1
                     Dim _param As String() = Split(_parameters(i), ";")
-                    If _param.Length > 1 Then
+                    If _param.Length > 2 Then
                         If _param(1).ToString = "Where" Then
                             If sql_W.Length > 4 Then
                                 sql_W.Append(" AND ")
@@ -598,7 +604,9 @@ Public Class QueryDesigner
                             ' "[Orders].[Total] > 100".
                             Dim sWhere As String = String.Format(_param(2).ToString, _param(0).ToString)
                             sql_W.Append(sWhere)
-                            If Group Then
+                            If _listed Then
+                                ' Already in SELECT
+                            ElseIf Group Then
                                 ' Only append when no group by for the column is selected
                                 ' And it is no "replace"
                                 If Not tbl.Rows(v)("colGroupBy").ToString = "" Then
@@ -609,6 +617,7 @@ Public Class QueryDesigner
                             Else
                                 sql_A.Append(tbl.Rows(v)("colColumnName") & " AS " & tbl.Rows(v)("colAlias"))
                             End If
+                            _listed = True
 
                         Else
                             ' A Replace entry puts the formatted text in SELECT instead of the
@@ -620,12 +629,12 @@ Public Class QueryDesigner
                             If _param(1).ToString = "Replace" Then ' Let others replace a field
                                 Dim sReplace As String = String.Format(_param(2).ToString, _param(0).ToString)
                                 If Group Then
-                                    If sql_G.Length > 4 Then
-                                        sql_G.Append(", ")
-                                    End If
                                     If Not tbl.Rows(v)("colGroupBy").ToString = "" Then
                                         sql_A.Append(GetFullName(sReplace, True, tbl.Rows(v)("colGroupBy").ToString) & " AS " & tbl.Rows(v)("colAlias"))
                                     Else
+                                        If sql_G.Length > 4 Then
+                                            sql_G.Append(", ")
+                                        End If
                                         sql_A.Append(sReplace & " AS " & tbl.Rows(v)("colAlias"))
                                         sql_G.Append(tbl.Rows(v)("colColumnName"))
                                     End If
@@ -837,12 +846,12 @@ Public Class QueryDesigner
             Dim tln As DevExpress.XtraTreeList.Nodes.TreeListNode = sender.focusednode
             ' If data table error
             Dim IsDataTable As Boolean = True
-            ' IsDataTable ends up False when the Tag casts to DataTable, so the delete branch runs
-            ' only for such nodes. A relation-tagged column node leaves it True.
+            ' IsDataTable ends up False when the Tag is a DataTable, so the delete branch runs
+            ' only for such nodes. A column node, untagged or relation-tagged, leaves it True.
             Dim dt As DataTable
             Try
                 dt = CType(tln.Tag, System.Data.DataTable)
-                IsDataTable = False
+                IsDataTable = dt Is Nothing
             Catch
             End Try
             If e.KeyCode = Keys.Delete And Not IsDataTable Then
@@ -987,6 +996,7 @@ Public Class QueryDesigner
                                     If (m_DataRelations(v).ParentTable.TableName = nodeTable.TableName) Then
                                         Atemp.Append("INNER JOIN " & m_DataRelations(v).ParentTable.TableName & " ON ")
                                         For i = 0 To m_DataRelations(v).ParentColumns.Count - 1
+                                            If i > 0 Then Atemp.Append(" AND ")
                                             Atemp.Append(m_DataRelations(v).ChildTable.TableName & "." & _
                                                          m_DataRelations(v).ChildColumns(i).ColumnName & " = " & _
                                                          m_DataRelations(v).ParentTable.TableName & "." & _
@@ -1323,9 +1333,9 @@ Public Class QueryDesigner
                     ' but writes to this file.
                     m_dsInfo = New HelpersInfo.HelpersInfoDataset().GetDataset
 
-                    If IO.File.Exists(m_FilePath) Then ' Get values already stored in xml
+                    If IO.File.Exists(m_SettingsPath) Then ' Get values already stored in xml
                         Dim dsTemp As New DataSet
-                        dsTemp.ReadXml(m_FilePath)
+                        dsTemp.ReadXml(m_SettingsPath)
                         HelpersInfo.CopyData.GetImportedData(dsTemp.Tables("SQL1"), m_dsInfo.Tables("SQL1"))
                         HelpersInfo.CopyData.GetImportedData(dsTemp.Tables("BFLT"), m_dsInfo.Tables("BFLT"))
                     End If

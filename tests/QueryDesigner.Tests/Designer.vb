@@ -17,9 +17,16 @@ Public MustInherit Class DesignerTest
         IO.Directory.CreateDirectory(IO.Path.Combine(Folder, "Reinvent"))
         Environment.SetEnvironmentVariable("OLEDB_DATA_DIR", Folder)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Folder)
+        Execute(IO.File.ReadAllText("SnelstartVoorbeeld.sql"))
+    End Sub
+
+    ''' <summary>
+    ''' Runs SQL on the test's database.
+    ''' </summary>
+    Protected Sub Execute(ByVal sql As String)
         Using conn As New SqliteConnection("Data Source=" & IO.Path.Combine(Folder, "SnelstartVoorbeeld.db"))
             conn.Open()
-            Using command As New SqliteCommand(IO.File.ReadAllText("SnelstartVoorbeeld.sql"), conn)
+            Using command As New SqliteCommand(sql, conn)
                 command.ExecuteNonQuery()
             End Using
         End Using

@@ -64,6 +64,13 @@ Public Class QueryDesignerTests
         Assert.Null(Added(d, "Facturen")("colFk"))
         Assert.Equal("INNER JOIN Klanten ON Facturen.KlantId = Klanten.KlantId", Added(d, "Klanten")("colFk"))
         Assert.Equal({"FactuurId", "KlantId", "Datum"}, Names(Added(d, "Facturen").Nodes, "colObjectName"))
+        ' A key of two columns joins on both.
+        Execute("CREATE TABLE Orders (Jaar INTEGER, Nr INTEGER, PRIMARY KEY (Jaar, Nr));" &
+                "CREATE TABLE Orderregels (Jaar INTEGER, Nr INTEGER, FOREIGN KEY (Jaar, Nr) REFERENCES Orders (Jaar, Nr))")
+        Dim composite = Open()
+        Drop(composite, "Orderregels")
+        Drop(composite, "Orders")
+        Assert.Equal("INNER JOIN Orders ON Orderregels.Jaar = Orders.Jaar AND Orderregels.Nr = Orders.Nr", Added(composite, "Orders")("colFk"))
     End Sub
 
     <Fact>
@@ -145,6 +152,17 @@ Public Class QueryDesignerTests
         Dim result = d.Get_ResultData
         Assert.Equal({"DE VRIES BV", "BAKKERIJ JANSEN"}, result.AsEnumerable.Select(Function(r) CStr(r("KlantNaam"))).ToArray)
         Assert.Equal(2L, result.Rows(1)("KlantId"))
+        ' A column with a Replace and two Where entries is listed once, and its aggregate adds
+        ' nothing to GROUP BY. An entry without a format adds nothing.
+        rows(2)("colParameter") = "[Klanten].[Plaats];Replace;LOWER({0})#[Klanten].[Plaats];Where;{0} <> 'Delft'#[Klanten].[Plaats];Where;{0} <> 'Amsterdam'#[Klanten].[Plaats];Where"
+        rows(2)("colGroupBy") = "Max"
+        rows(2)("colSort") = ""
+        CallPrivate(d, "GridView1_ValidateRow", d.GridView1, New DevExpress.XtraGrid.Views.Base.ValidateRowEventArgs(2, rows(2)))
+        Assert.Equal(" SELECT COUNT([Klanten].[KlantId]) AS [KlantId], UPPER([Klanten].[Naam]) AS [KlantNaam], MAX(LOWER([Klanten].[Plaats])) AS [Plaats]" &
+                     " FROM Facturen INNER JOIN Klanten ON Facturen.KlantId = Klanten.KlantId" &
+                     " WHERE [Klanten].[KlantId] > 0 AND [Klanten].[Plaats] <> 'Delft' AND [Klanten].[Plaats] <> 'Amsterdam'" &
+                     " GROUP BY [Klanten].[Naam] ORDER BY [Klanten].[Naam] DESC ", d.GetSql)
+        Assert.Equal({"BAKKERIJ JANSEN 2 utrecht"}, d.Get_ResultData.AsEnumerable.Select(Function(r) r("KlantNaam") & " " & r("KlantId") & " " & r("Plaats")).ToArray)
     End Sub
 
     <Fact>
@@ -163,6 +181,11 @@ Public Class QueryDesignerTests
         CallPrivate(d, "GridView1_ValidateRow", d.GridView1, New DevExpress.XtraGrid.Views.Base.ValidateRowEventArgs(2, Nothing))
         Assert.EndsWith(" WHERE [Klanten].[Plaats] = 'Utrecht'", d.GetSql)
         Assert.Equal(2, d.Get_ResultData.Rows.Count)
+        ' An entry without a value loads with an empty one.
+        Using edit As New ParameterEdit("[Klanten].[Plaats]", "[Klanten].[Plaats];Where")
+            edit.Show()
+            Assert.Equal("", CType(Field(edit, "m_dt"), DataTable).Rows(0)("colValue"))
+        End Using
     End Sub
 
     <Fact>
@@ -270,5 +293,9 @@ Public Class QueryDesignerTests
         fields.Add("KlantId", "[Id]", "Klanten")
         Assert.Equal("KlantId", fields.GetFieldByIndex(1))
         Assert.Equal("KlantId AS [Id]", fields.GetFieldCompleteByIndex(1))
+        ' A field named as another field's alias is still added.
+        fields.Add("Naam", "Plaats", "Klanten")
+        fields.Add("Plaats", "[Plaats]", "Klanten")
+        Assert.True(fields.Exists("[Plaats]"))
     End Sub
 End Class

@@ -24,8 +24,10 @@ Public Class Connection
                 Dim _con As New System.Text.StringBuilder
                 For index = 0 To m_iConn.parameters.Count - 1
                     ' Each setting becomes "Key=Value;" in the order it was added, so keys "A" and
-                    ' "B" with values "1" and "2" give "A=1;B=2;".
-                    _con.Append(m_iConn.Item(index).Key & "=" & m_iConn.Item(index).Value & ";")
+                    ' "B" with values "1" and "2" give "A=1;B=2;". A value holding ";", "=" or a
+                    ' quote is quoted.
+                    System.Data.Common.DbConnectionStringBuilder.AppendKeyValuePair(_con, m_iConn.Item(index).Key, m_iConn.Item(index).Value)
+                    _con.Append(";")
                 Next
                 Return _con.ToString
             Catch

@@ -8,7 +8,7 @@ Public Class Fieldfactory
     Public fields As New Collection
 
     Public Sub Add(parField As String, parAlias As String, parTable As String)
-        If Not Exists(parField) Then
+        If Not Exists(parAlias) Then
             fields.Add(New String() {parField, parAlias, parTable})
         End If
     End Sub
