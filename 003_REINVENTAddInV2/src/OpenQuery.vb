@@ -31,7 +31,8 @@ Public Class OpenQuery
             folder = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Reinvent"
 
         ' Each immediate subfolder is one stored query. Files directly in the data folder are not
-        ' listed.
+        ' listed, and a data folder that doesn't exist yet lists nothing.
+        If Not Directory.Exists(folder) Then Exit Sub
         For Each ddir As String In Directory.GetDirectories(folder)
             Dim ddir_info As New DirectoryInfo(ddir)
             Dim Dr As DataRow = m_table.NewRow
@@ -51,7 +52,8 @@ Public Class OpenQuery
             ' designer.
             Me.Close()
             ODesigner.ShowDialog()
-        Catch
+        Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
     Function GetCurrentRow() As DataRow
@@ -71,7 +73,8 @@ Public Class OpenQuery
             Dim ODesigner As New Alrorex.NET.Query.Designer.QueryDesigner(New iniConnString().ReadValue(dr("colPath")), dr("colPath") & "\data.xml", True, Version.IsFullVersion, dr("colName"))
             Me.Close()
             ODesigner.ShowDialog()
-        Catch
+        Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click

@@ -56,6 +56,8 @@ Public Class ReinventMenu
             ini.WriteValue(x, "")
         Else
             cn = DataLink.PromptNew
+            ' A cancelled dialog gives no connection, and nothing is saved.
+            If cn Is Nothing Then Exit Sub
 
             strConn = cn.ConnectionString
 
@@ -76,10 +78,9 @@ Public Class ReinventMenu
                 Dim result As New DataTable
                 result = frmQuery.Get_ResultData
 
-                ' Start Excel and get Application object.
+                ' Get the running Excel's Application object.
                 Dim oXL As Excel.Application
                 Dim oSheet As Excel.Worksheet
-                oXL = New Excel.Application
 
                 oXL = CType(GetObject(, "Excel.application"), Excel.Application)
 

@@ -42,6 +42,9 @@ Public Class AddInTests
     Public Sub Connecting_without_a_stored_connection_saves_the_new_one()
         File.Delete(SettingsFile)
         Dialog.Answering(Sub() m_Host.Button("Verbinding instellen").PerformClick(),
+                         New Dialog("Data Link Properties", Sub(f) Dialog.Click(f, "cmdCancel")))
+        Assert.False(File.Exists(SettingsFile))
+        Dialog.Answering(Sub() m_Host.Button("Verbinding instellen").PerformClick(),
                          New Dialog("Data Link Properties", Sub(f)
                                                                 Assert.Equal("", f.Controls.Find("txtConnectionString", True).Single.Text)
                                                                 TypeInto(Host.CONN)(f)
@@ -170,6 +173,11 @@ Public Class AddInTests
                                                          End Sub))
         End Using
         Assert.Equal({"Anna Utrecht", "Bram Amsterdam"}, Rows(result))
+        ' A data folder that doesn't exist yet lists nothing.
+        Directory.Delete(NewDataPath())
+        Using frm As New OpenQuery
+            Assert.Empty(Listed(frm))
+        End Using
     End Sub
 
     <Fact>
