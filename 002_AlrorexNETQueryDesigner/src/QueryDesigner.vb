@@ -289,7 +289,7 @@ Public Class QueryDesigner
     ''' <summary>
     ''' Only object cells of relation-tagged column nodes get the button editor.
     ''' </summary>
-    Private Sub TreeList1_CustomNodeCellEdit(ByVal sender As Object, ByVal e As DevExpress.XtraTreeList.GetCustomNodeCellEditEventArgs) Handles TreeList2.CustomNodeCellEdit
+    Private Sub TreeList2_CustomNodeCellEdit(ByVal sender As Object, ByVal e As DevExpress.XtraTreeList.GetCustomNodeCellEditEventArgs) Handles TreeList2.CustomNodeCellEdit
         If Not e.Column.FieldName = "colObjectName" Then
             Exit Sub
         End If
@@ -454,7 +454,7 @@ Public Class QueryDesigner
 #End Region
 
     Private m_Clicked As Boolean = False
-    Private Sub TreeList1_CustomDrawNodeCell_1(ByVal sender As Object, ByVal e As DevExpress.XtraTreeList.CustomDrawNodeCellEventArgs) Handles TreeList1.CustomDrawNodeCell
+    Private Sub TreeList1_CustomDrawNodeCell(ByVal sender As Object, ByVal e As DevExpress.XtraTreeList.CustomDrawNodeCellEventArgs) Handles TreeList1.CustomDrawNodeCell
         Dim isFocusedCell As Boolean = (e.Column Is Me.TreeList1.FocusedColumn) AndAlso (e.Node Is Me.TreeList1.FocusedNode)
 
         ' The other cells of the focused row keep the default drawing.
@@ -519,7 +519,7 @@ Public Class QueryDesigner
     ''' Writes the edited join both into the editor and into the node's colFk cell, which CreateSQL
     ''' reads for the FROM clause. Any error is swallowed.
     ''' </summary>
-    Private Sub RepositoryItemButtonEdit2_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles riJoin.ButtonClick, riJoin.ButtonPressed
+    Private Sub riJoin_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles riJoin.ButtonClick, riJoin.ButtonPressed
         Try
             Dim tln As DevExpress.XtraTreeList.Nodes.TreeListNode = CType(sender.parent.focusednode, DevExpress.XtraTreeList.Nodes.TreeListNode)
             Dim Additional As New UserJoin(tln.Tag, m_Tables, tln.Tag.TableName, sender.text)

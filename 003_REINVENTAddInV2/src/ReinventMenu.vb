@@ -68,7 +68,7 @@ Public Class ReinventMenu
         End If
     End Sub
 
-    Private Sub Button1_Click_1(sender As Object, e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles Button1.Click
+    Private Sub Button1_Click(sender As Object, e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles Button1.Click
         Dim frmQuery As New Alrorex.NET.Query.Designer.QueryDesigner((New Helpers).Get_Connectiostring, Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Reinvent\data.xml", True, Version.IsFullVersion, "")
         frmQuery.ShowDialog()
 
