@@ -175,8 +175,8 @@ Public Class QueryDesigner
                 ' and any later table needs one.
                 If TreeList2.AllNodesCount > 1 Then
                     ' Get connected table
-                    Dim Atemp As New System.Text.StringBuilder
-                    Atemp.Append("")
+                    Dim sJoin As New System.Text.StringBuilder
+                    sJoin.Append("")
                     ' Loop through all the relations
                     For v = 1 To m_DataRelations.AllRelations.Count
                         ' If a table exists with the droped table add it
@@ -185,10 +185,10 @@ Public Class QueryDesigner
                             ' collected relations where the dropped table is the parent. For
                             ' example, a relation OrderLines.OrderId to Orders.Id gives "INNER
                             ' JOIN Orders ON OrderLines.OrderId = Orders.Id".
-                            Atemp.Append("INNER JOIN " & m_DataRelations(v).ParentTable.TableName & " ON ")
+                            sJoin.Append("INNER JOIN " & m_DataRelations(v).ParentTable.TableName & " ON ")
                             For i = 0 To m_DataRelations(v).ParentColumns.Count - 1
-                                If i > 0 Then Atemp.Append(" AND ")
-                                Atemp.Append(m_DataRelations(v).ChildTable.TableName & "." & _
+                                If i > 0 Then sJoin.Append(" AND ")
+                                sJoin.Append(m_DataRelations(v).ChildTable.TableName & "." & _
                                              m_DataRelations(v).ChildColumns(i).ColumnName & " = " & _
                                              m_DataRelations(v).ParentTable.TableName & "." & _
                                              m_DataRelations(v).ParentColumns(i).ColumnName)
@@ -197,17 +197,17 @@ Public Class QueryDesigner
                     Next
                     ' With no known relation the user types the join. An empty result ends the
                     ' drop before any node is appended.
-                    If Atemp.ToString = "" Then
-                        Dim Additional As New UserJoin(dragNodeDataTable, m_Tables, dragNodeDataTable.TableName, "")
-                        Additional.ShowDialog()
-                        If Not Additional.GetJoin.ToString = "" Then
-                            Atemp.Append(Additional.GetJoin)
+                    If sJoin.ToString = "" Then
+                        Dim frmJoin As New UserJoin(dragNodeDataTable, m_Tables, dragNodeDataTable.TableName, "")
+                        frmJoin.ShowDialog()
+                        If Not frmJoin.GetJoin.ToString = "" Then
+                            sJoin.Append(frmJoin.GetJoin)
                         Else
                             m_Tables.Remove(dragNodeDataTable)
                             Exit Sub
                         End If
                     End If
-                    Node = TreeList2.AppendNode(New Object() {dragNodeDataTable.TableName, Atemp.ToString}, -1)
+                    Node = TreeList2.AppendNode(New Object() {dragNodeDataTable.TableName, sJoin.ToString}, -1)
                 Else
                     Node = TreeList2.AppendNode(New Object() {dragNodeDataTable.TableName, Nothing}, -1)
                 End If
@@ -401,13 +401,13 @@ Public Class QueryDesigner
     ''' </summary>
     Private Sub NodeRefact(ByVal parnode As DevExpress.XtraTreeList.Nodes.TreeListNode, ByVal parFactory As query.Fieldfactory)
         For Each treeListNode As DevExpress.XtraTreeList.Nodes.TreeListNode In parnode.Nodes
-            Dim doesNameContain As Boolean = True
+            Dim isColumnNode As Boolean = True
             If Not treeListNode.Tag Is Nothing Then
                 If treeListNode.Tag.GetType Is GetType(System.Data.DataTable) Then
-                    doesNameContain = False
+                    isColumnNode = False
                 End If
             End If
-            If treeListNode.Checked And doesNameContain Then
+            If treeListNode.Checked And isColumnNode Then
                 Dim dt As DataTable = CType(treeListNode.ParentNode.Tag, DataTable)
                 For count = 0 To dt.Columns.Count - 1
                     If dt.Columns(count).ColumnName = treeListNode("colObjectName") Then
@@ -416,13 +416,13 @@ Public Class QueryDesigner
                         row("colColumnName") = "[" & dt.TableName & "].[" & dt.Columns(count).ColumnName & "]"
                         row("colAlias") = "[" & dt.Columns(count).ColumnName & "]"
                         row("colTable") = dt.TableName
-                        Dim strAil As String = ""
-                        GetParameters(dt.Columns(count).ColumnName, dt.TableName, row, parFactory, strAil)
+                        Dim strAlias As String = ""
+                        GetParameters(dt.Columns(count).ColumnName, dt.TableName, row, parFactory, strAlias)
                         tbl.Rows.Add(row)
                         ' Register the alias so that a second row for the same column takes the
                         ' next saved entry rather than this one.
-                        If Not parFactory.Exists(strAil) Then
-                            parFactory.Add(dt.Columns(count).ColumnName, strAil, dt.TableName)
+                        If Not parFactory.Exists(strAlias) Then
+                            parFactory.Add(dt.Columns(count).ColumnName, strAlias, dt.TableName)
                         End If
                     End If
                 Next
@@ -522,14 +522,14 @@ Public Class QueryDesigner
     Private Sub riJoin_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles riJoin.ButtonClick, riJoin.ButtonPressed
         Try
             Dim tln As DevExpress.XtraTreeList.Nodes.TreeListNode = CType(sender.parent.focusednode, DevExpress.XtraTreeList.Nodes.TreeListNode)
-            Dim Additional As New UserJoin(tln.Tag, m_Tables, tln.Tag.TableName, sender.text)
-            Additional.ShowDialog()
-            If Not Additional.GetJoin.ToString = "" Then
+            Dim frmJoin As New UserJoin(tln.Tag, m_Tables, tln.Tag.TableName, sender.text)
+            frmJoin.ShowDialog()
+            If Not frmJoin.GetJoin.ToString = "" Then
                 TreeList2.BeginUpdate()
                 Dim TextEdit As DevExpress.XtraEditors.ButtonEdit = TryCast(sender, DevExpress.XtraEditors.ButtonEdit)
-                TextEdit.EditValue = Additional.GetJoin.ToString
-                TextEdit.Text = Additional.GetJoin.ToString
-                tln(("colFk")) = Additional.GetJoin.ToString
+                TextEdit.EditValue = frmJoin.GetJoin.ToString
+                TextEdit.Text = frmJoin.GetJoin.ToString
+                tln(("colFk")) = frmJoin.GetJoin.ToString
                 tln.Selected = True
                 TreeList2.EndUpdate()
                 CreateSQL()
@@ -548,13 +548,13 @@ Public Class QueryDesigner
     Private Sub CreateSQL()
         ' Builds SELECT, FROM, WHERE, GROUP BY and ORDER BY from tbl and TreeList2, then writes
         ' the text to MemoEdit1. GetSql, the preview and Get_ResultData all read it from there.
-        Dim sql_A, sql_F, sql_W As StringBuilder
+        Dim sql_A, sql_O, sql_W As StringBuilder
         ' Define the different declarations
         sql_A = New StringBuilder
         Dim sql_G As StringBuilder = New StringBuilder
-        sql_F = New StringBuilder
+        sql_O = New StringBuilder
         sql_W = New StringBuilder
-        sql_F.Append("")
+        sql_O.Append("")
         sql_W.Append("")
         ' See if a group by is used.
         ' If so the other fields must be wrapped in a count function
@@ -663,15 +663,15 @@ Public Class QueryDesigner
             End If
             ' Ascending adds the column alone, and Descending adds it followed by " DESC ".
             If tbl.Rows(v)("colSort").ToString = "Ascending" Then
-                If sql_F.Length > 4 Then
-                    sql_F.Append(", ")
+                If sql_O.Length > 4 Then
+                    sql_O.Append(", ")
                 End If
-                sql_F.Append(tbl.Rows(v)("colColumnName"))
+                sql_O.Append(tbl.Rows(v)("colColumnName"))
             ElseIf tbl.Rows(v)("colSort").ToString = "Descending" Then
-                If sql_F.Length > 4 Then
-                    sql_F.Append(", ")
+                If sql_O.Length > 4 Then
+                    sql_O.Append(", ")
                 End If
-                sql_F.Append(tbl.Rows(v)("colColumnName") & " DESC ")
+                sql_O.Append(tbl.Rows(v)("colColumnName") & " DESC ")
             End If
         Next
 
@@ -690,20 +690,20 @@ Public Class QueryDesigner
         End If
 
         ' Create a relation ship
-        Dim tries As New StringBuilder
-        tries.Append("")
+        Dim sql_J As New StringBuilder
+        sql_J.Append("")
         For Each t As DevExpress.XtraTreeList.Nodes.TreeListNode In TreeList2.Nodes
             ' Only the first top-level node yields the FROM table, and every later node adds its
             ' join text. After " FROM x" the builder is longer than four characters, so this test
             ' fails from then on.
-            If tries.Length < 4 Then
-                tries.Append(" FROM " & t("colObjectName"))
+            If sql_J.Length < 4 Then
+                sql_J.Append(" FROM " & t("colObjectName"))
             End If
             ' In Visual Basic an "=" comparison with Nothing is also true for an empty string, so
             ' unset and empty join cells are both skipped. DBNull is tested separately.
             If Not t("colFk") = Nothing Then
                 If Not t("colFk").Equals(DBNull.Value) Then
-                    tries.Append(" " & t("colFk"))
+                    sql_J.Append(" " & t("colFk"))
                 End If
             End If
         Next
@@ -712,13 +712,13 @@ Public Class QueryDesigner
             ' GROUP BY is written only when grouping is on and at least one non-aggregated column
             ' exists. Example: " SELECT SUM([O].[Total]) AS [Total], [O].[Region] AS [Region] FROM
             ' O GROUP BY [O].[Region]".
-            MemoEdit1.Text = " SELECT " & sql_A.ToString & tries.ToString & IIf(sql_W.Length > 4, _
-                             " WHERE " & sql_W.ToString, "") & " GROUP BY " & sql_G.ToString & IIf(sql_F.Length > 4, _
-                             " ORDER BY " & sql_F.ToString, "")
+            MemoEdit1.Text = " SELECT " & sql_A.ToString & sql_J.ToString & IIf(sql_W.Length > 4, _
+                             " WHERE " & sql_W.ToString, "") & " GROUP BY " & sql_G.ToString & IIf(sql_O.Length > 4, _
+                             " ORDER BY " & sql_O.ToString, "")
         Else
-            MemoEdit1.Text = " SELECT " & sql_A.ToString & tries.ToString & IIf(sql_W.Length > 4, _
-                             " WHERE " & sql_W.ToString, "") & IIf(sql_F.Length > 4, _
-                             " ORDER BY " & sql_F.ToString, "")
+            MemoEdit1.Text = " SELECT " & sql_A.ToString & sql_J.ToString & IIf(sql_W.Length > 4, _
+                             " WHERE " & sql_W.ToString, "") & IIf(sql_O.Length > 4, _
+                             " ORDER BY " & sql_O.ToString, "")
         End If
 
     End Sub
@@ -845,16 +845,16 @@ Public Class QueryDesigner
         Try
             Dim tln As DevExpress.XtraTreeList.Nodes.TreeListNode = sender.focusednode
             ' If data table error
-            Dim IsDataTable As Boolean = True
-            ' IsDataTable ends up False when the Tag is a DataTable, so the delete branch runs
+            Dim IsColumnNode As Boolean = True
+            ' IsColumnNode ends up False when the Tag is a DataTable, so the delete branch runs
             ' only for such nodes. A column node, untagged or relation-tagged, leaves it True.
             Dim dt As DataTable
             Try
                 dt = CType(tln.Tag, System.Data.DataTable)
-                IsDataTable = dt Is Nothing
+                IsColumnNode = dt Is Nothing
             Catch
             End Try
-            If e.KeyCode = Keys.Delete And Not IsDataTable Then
+            If e.KeyCode = Keys.Delete And Not IsColumnNode Then
                 If MsgBox("Are you sure you want to delete this record?", vbYesNo, "Delete") = vbYes Then
                     ' Unchecking first clears the table's columns, so the rebuild below drops its
                     ' rows before the node itself is deleted at the end.
@@ -886,7 +886,7 @@ Public Class QueryDesigner
                     End If
                     Dim myfields As New query.Fieldfactory
                     For Each n As DevExpress.XtraTreeList.Nodes.TreeListNode In TreeList2.Nodes
-                        If Not IsDataTable Then
+                        If Not IsColumnNode Then
                             NodeRefact(n, myfields)
                         Else
                             NodeRefact(n, myfields)
@@ -988,33 +988,33 @@ Public Class QueryDesigner
                             Dim node As DevExpress.XtraTreeList.Nodes.TreeListNode
                             If TreeList2.AllNodesCount > 1 Then
                                 ' Get connected table
-                                Dim Atemp As New System.Text.StringBuilder
-                                Atemp.Append("")
+                                Dim sJoin As New System.Text.StringBuilder
+                                sJoin.Append("")
                                 ' Loop through all the relations
                                 For v = 1 To m_DataRelations.AllRelations.Count
                                     ' If a table exists with the droped table add it
                                     If (m_DataRelations(v).ParentTable.TableName = nodeTable.TableName) Then
-                                        Atemp.Append("INNER JOIN " & m_DataRelations(v).ParentTable.TableName & " ON ")
+                                        sJoin.Append("INNER JOIN " & m_DataRelations(v).ParentTable.TableName & " ON ")
                                         For i = 0 To m_DataRelations(v).ParentColumns.Count - 1
-                                            If i > 0 Then Atemp.Append(" AND ")
-                                            Atemp.Append(m_DataRelations(v).ChildTable.TableName & "." & _
+                                            If i > 0 Then sJoin.Append(" AND ")
+                                            sJoin.Append(m_DataRelations(v).ChildTable.TableName & "." & _
                                                          m_DataRelations(v).ChildColumns(i).ColumnName & " = " & _
                                                          m_DataRelations(v).ParentTable.TableName & "." & _
                                                          m_DataRelations(v).ParentColumns(i).ColumnName)
                                         Next
                                     End If
                                 Next
-                                If Atemp.ToString = "" Then
-                                    Dim Additional As New UserJoin(nodeTable, m_Tables, nodeTable.TableName, "")
-                                    Additional.ShowDialog()
-                                    If Not Additional.GetJoin.ToString = "" Then
-                                        Atemp.Append(Additional.GetJoin)
+                                If sJoin.ToString = "" Then
+                                    Dim frmJoin As New UserJoin(nodeTable, m_Tables, nodeTable.TableName, "")
+                                    frmJoin.ShowDialog()
+                                    If Not frmJoin.GetJoin.ToString = "" Then
+                                        sJoin.Append(frmJoin.GetJoin)
                                     Else
                                         m_Tables.Remove(nodeTable)
                                         Exit Sub
                                     End If
                                 End If
-                                node = TreeList2.AppendNode(New Object() {nodeTable.TableName, Atemp.ToString}, -1)
+                                node = TreeList2.AppendNode(New Object() {nodeTable.TableName, sJoin.ToString}, -1)
                             Else
                                 node = TreeList2.AppendNode(New Object() {nodeTable.TableName, Nothing}, -1)
                             End If
@@ -1121,11 +1121,11 @@ Public Class QueryDesigner
                                 row("colColumnName") = "[" & dt.TableName & "].[" & dt.Columns(count).ColumnName & "]"
                                 row("colAlias") = "[" & dt.Columns(count).ColumnName & "]"
                                 row("colTable") = dt.TableName
-                                Dim strAil As String = ""
-                                GetParameters(parField, parTable, row, parFields, strAil)
+                                Dim strAlias As String = ""
+                                GetParameters(parField, parTable, row, parFields, strAlias)
                                 tbl.Rows.Add(row)
-                                If Not parFields.Exists(strAil) Then
-                                    parFields.Add(parField, strAil, parTable)
+                                If Not parFields.Exists(strAlias) Then
+                                    parFields.Add(parField, strAlias, parTable)
                                 End If
                             End If
                         Next
@@ -1140,13 +1140,13 @@ Public Class QueryDesigner
     ''' Looks up the saved settings for "[table].[field]" and copies alias, parameter, group and
     ''' sort into parRow. The first saved row whose alias the factory has not yet seen wins, so a
     ''' column saved twice under different aliases restores as two rows. Without a match, parRow and
-    ''' parAli keep their values.
+    ''' parAlias keep their values.
     ''' </summary>
-    Private Sub GetParameters(ByVal parField As String, ByVal parTable As String, ByRef parRow As DataRow, ByVal parFields As query.Fieldfactory, ByRef parAli As String)
+    Private Sub GetParameters(ByVal parField As String, ByVal parTable As String, ByRef parRow As DataRow, ByVal parFields As query.Fieldfactory, ByRef parAlias As String)
         For count = 0 To m_tblColInfo.dtColumnInfo.Rows.Count - 1
             If (m_tblColInfo.dtColumnInfo.Rows(count)("CNN") = "[" & parTable & "].[" & parField & "]") Then
                 If Not parFields.Exists(m_tblColInfo.dtColumnInfo.Rows(count)("ALI").ToString) Then
-                    parAli = m_tblColInfo.dtColumnInfo.Rows(count)("ALI").ToString
+                    parAlias = m_tblColInfo.dtColumnInfo.Rows(count)("ALI").ToString
                     parRow("colAlias") = m_tblColInfo.dtColumnInfo.Rows(count)("ALI").ToString
 
                     parRow("colParameter") = m_tblColInfo.dtColumnInfo.Rows(count)("PRM").ToString
@@ -1243,9 +1243,9 @@ Public Class QueryDesigner
         Dim Parameters As String = ""
         Try
             Parameters = edit.Text
-            Dim testedit = New ParameterEdit(CType(Row("colColumnName"), String), Parameters)
-            testedit.ShowDialog()
-            edit.Text = testedit.Get_Parameterstring
+            Dim frmParameters = New ParameterEdit(CType(Row("colColumnName"), String), Parameters)
+            frmParameters.ShowDialog()
+            edit.Text = frmParameters.Get_Parameterstring
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
