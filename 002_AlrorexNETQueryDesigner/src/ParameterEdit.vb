@@ -33,8 +33,8 @@ Public Class ParameterEdit
                 If larPar.Length > 1 Then
                     Dim drNewRow As DataRow
                     drNewRow = m_dt.NewRow()
-                    drNewRow.Item("colFieldname") = larPar(0).ToString
-                    drNewRow.Item("colType") = larPar(1).ToString
+                    drNewRow.Item("colFieldname") = larPar(0)
+                    drNewRow.Item("colType") = larPar(1)
                     ' An entry without a value part gets an empty value.
                     drNewRow.Item("colValue") = If(larPar.Length > 2, larPar(2), "")
                     m_dt.Rows.Add(drNewRow)

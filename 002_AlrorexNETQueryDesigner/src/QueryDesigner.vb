@@ -176,7 +176,6 @@ Public Class QueryDesigner
                 If TreeList2.AllNodesCount > 1 Then
                     ' Get connected table
                     Dim sJoin As New System.Text.StringBuilder
-                    sJoin.Append("")
                     ' Loop through all the relations
                     For v = 1 To m_DataRelations.AllRelations.Count
                         ' If a table exists with the droped table add it
@@ -200,7 +199,7 @@ Public Class QueryDesigner
                     If sJoin.ToString = "" Then
                         Dim frmJoin As New UserJoin(dragNodeDataTable, m_Tables, dragNodeDataTable.TableName, "")
                         frmJoin.ShowDialog()
-                        If Not frmJoin.GetJoin.ToString = "" Then
+                        If Not frmJoin.GetJoin = "" Then
                             sJoin.Append(frmJoin.GetJoin)
                         Else
                             m_Tables.Remove(dragNodeDataTable)
@@ -333,7 +332,6 @@ Public Class QueryDesigner
             ByVal e As DevExpress.XtraTreeList.NodeEventArgs) Handles TreeList2.AfterCheckNode
         ' Snapshot tbl before it is cleared, because Compare reads this copy to restore rows whose
         ' aliases were edited. It is disposed at the end of the handler.
-        m_dtClone = New DataTable
         m_dtClone = tbl.Clone
         For i = 0 To tbl.Rows.Count - 1
             m_dtClone.ImportRow(tbl.Rows(i))
@@ -524,12 +522,12 @@ Public Class QueryDesigner
             Dim tln As DevExpress.XtraTreeList.Nodes.TreeListNode = CType(sender.parent.focusednode, DevExpress.XtraTreeList.Nodes.TreeListNode)
             Dim frmJoin As New UserJoin(tln.Tag, m_Tables, tln.Tag.TableName, sender.text)
             frmJoin.ShowDialog()
-            If Not frmJoin.GetJoin.ToString = "" Then
+            If Not frmJoin.GetJoin = "" Then
                 TreeList2.BeginUpdate()
                 Dim TextEdit As DevExpress.XtraEditors.ButtonEdit = TryCast(sender, DevExpress.XtraEditors.ButtonEdit)
-                TextEdit.EditValue = frmJoin.GetJoin.ToString
-                TextEdit.Text = frmJoin.GetJoin.ToString
-                tln(("colFk")) = frmJoin.GetJoin.ToString
+                TextEdit.EditValue = frmJoin.GetJoin
+                TextEdit.Text = frmJoin.GetJoin
+                tln("colFk") = frmJoin.GetJoin
                 tln.Selected = True
                 TreeList2.EndUpdate()
                 CreateSQL()
@@ -554,8 +552,6 @@ Public Class QueryDesigner
         Dim sql_G As StringBuilder = New StringBuilder
         sql_O = New StringBuilder
         sql_W = New StringBuilder
-        sql_O.Append("")
-        sql_W.Append("")
         ' See if a group by is used.
         ' If so the other fields must be wrapped in a count function
         Dim Group As Boolean = False
@@ -596,13 +592,13 @@ Public Class QueryDesigner
                 For i = 0 To _parameters.Length - 1
                     Dim _param As String() = Split(_parameters(i), ";")
                     If _param.Length > 2 Then
-                        If _param(1).ToString = "Where" Then
+                        If _param(1) = "Where" Then
                             If sql_W.Length > 4 Then
                                 sql_W.Append(" AND ")
                             End If
                             ' For example, "100;Where;[Orders].[Total] > {0}" yields
                             ' "[Orders].[Total] > 100".
-                            Dim sWhere As String = String.Format(_param(2).ToString, _param(0).ToString)
+                            Dim sWhere As String = String.Format(_param(2), _param(0))
                             sql_W.Append(sWhere)
                             If _listed Then
                                 ' Already in SELECT
@@ -626,8 +622,8 @@ Public Class QueryDesigner
                             ' aggregate, the original column name goes into GROUP BY here. That is
                             ' why the GROUP BY loop further down skips rows whose parameter
                             ' contains "Replace".
-                            If _param(1).ToString = "Replace" Then ' Let others replace a field
-                                Dim sReplace As String = String.Format(_param(2).ToString, _param(0).ToString)
+                            If _param(1) = "Replace" Then ' Let others replace a field
+                                Dim sReplace As String = String.Format(_param(2), _param(0))
                                 If Group Then
                                     If Not tbl.Rows(v)("colGroupBy").ToString = "" Then
                                         sql_A.Append(GetFullName(sReplace, True, tbl.Rows(v)("colGroupBy").ToString) & " AS " & tbl.Rows(v)("colAlias"))
@@ -691,7 +687,6 @@ Public Class QueryDesigner
 
         ' Create a relation ship
         Dim sql_J As New StringBuilder
-        sql_J.Append("")
         For Each t As DevExpress.XtraTreeList.Nodes.TreeListNode In TreeList2.Nodes
             ' Only the first top-level node yields the FROM table, and every later node adds its
             ' join text. After " FROM x" the builder is longer than four characters, so this test
@@ -744,12 +739,12 @@ Public Class QueryDesigner
         For i = 0 To rowParts.Length - 1
             Dim _param As String() = Split(rowParts(i), ";")
             If _param.Length > 1 Then
-                If _param(1).ToString = 0 Then
+                If _param(1) = 0 Then
                     Type = Enums.ParameterType.Where
-                    Return _param(0).ToString & " = " & _param(2).ToString
-                ElseIf _param(1).ToString = 1 Then
+                    Return _param(0) & " = " & _param(2)
+                ElseIf _param(1) = 1 Then
                     Type = Enums.ParameterType.Replace
-                    Return _param(2).ToString & "(" & _param(0).ToString & ")"
+                    Return _param(2) & "(" & _param(0) & ")"
                 End If
             End If
         Next
@@ -886,12 +881,7 @@ Public Class QueryDesigner
                     End If
                     Dim myfields As New query.Fieldfactory
                     For Each n As DevExpress.XtraTreeList.Nodes.TreeListNode In TreeList2.Nodes
-                        If Not IsColumnNode Then
-                            NodeRefact(n, myfields)
-                        Else
-                            NodeRefact(n, myfields)
-                        End If
-
+                        NodeRefact(n, myfields)
                     Next
                     TreeList2.DeleteNode(tln)
                     CreateSQL()
@@ -989,7 +979,6 @@ Public Class QueryDesigner
                             If TreeList2.AllNodesCount > 1 Then
                                 ' Get connected table
                                 Dim sJoin As New System.Text.StringBuilder
-                                sJoin.Append("")
                                 ' Loop through all the relations
                                 For v = 1 To m_DataRelations.AllRelations.Count
                                     ' If a table exists with the droped table add it
@@ -1007,7 +996,7 @@ Public Class QueryDesigner
                                 If sJoin.ToString = "" Then
                                     Dim frmJoin As New UserJoin(nodeTable, m_Tables, nodeTable.TableName, "")
                                     frmJoin.ShowDialog()
-                                    If Not frmJoin.GetJoin.ToString = "" Then
+                                    If Not frmJoin.GetJoin = "" Then
                                         sJoin.Append(frmJoin.GetJoin)
                                     Else
                                         m_Tables.Remove(nodeTable)
@@ -1067,7 +1056,7 @@ Public Class QueryDesigner
                             m_Tables.Add(nodeTable)
                             Dim node As DevExpress.XtraTreeList.Nodes.TreeListNode
                             If TreeList2.AllNodesCount > 1 Then
-                                node = TreeList2.AppendNode(New Object() {nodeTable.TableName, srel.ToString}, -1)
+                                node = TreeList2.AppendNode(New Object() {nodeTable.TableName, srel}, -1)
                             Else
                                 node = TreeList2.AppendNode(New Object() {nodeTable.TableName, Nothing}, -1)
                             End If
@@ -1211,10 +1200,10 @@ Public Class QueryDesigner
 
 #Region "Preview results"
     Private Sub CmdExecute_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdExecute.Click
-        If Not MemoEdit1.Text.ToString = "" Then
+        If Not MemoEdit1.Text = "" Then
             ' The preview uses the caller's connection string as given, not m_OLEConn with the
             ' provider prefix.
-            Dim report As ExecuteSql = New ExecuteSql(m_connectionstring, MemoEdit1.Text.ToString)
+            Dim report As ExecuteSql = New ExecuteSql(m_connectionstring, MemoEdit1.Text)
             report.ShowDialog()
         End If
     End Sub
@@ -1423,14 +1412,6 @@ Public Class QueryDesigner
         While TreeList2.Nodes.Count <> 0
 
             For Each n As DevExpress.XtraTreeList.Nodes.TreeListNode In TreeList2.Nodes
-                Dim IsDataTable As Boolean = True
-                Dim dt As DataTable
-                Try
-                    dt = CType(n.Tag, System.Data.DataTable)
-                    IsDataTable = False
-                Catch
-                End Try
-
                 n.Checked = False
 
                 Dim treeDt As DataTable = CType(n.Tag, DataTable)
@@ -1460,12 +1441,7 @@ Public Class QueryDesigner
                 End If
                 Dim myfields As New query.Fieldfactory
                 For Each n2 As DevExpress.XtraTreeList.Nodes.TreeListNode In TreeList2.Nodes
-                    If Not IsDataTable Then
-                        NodeRefact(n2, myfields)
-                    Else
-                        NodeRefact(n2, myfields)
-                    End If
-
+                    NodeRefact(n2, myfields)
                 Next
                 TreeList2.DeleteNode(n)
                 CreateSQL()

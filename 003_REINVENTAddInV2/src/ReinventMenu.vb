@@ -30,30 +30,29 @@ Public Class ReinventMenu
         ' http:'www.dbforums.com/showthread.php?t=672389
         Dim DataLink As New DataLinks()
         Dim cn As New Connection
-        Dim strConn As String
 
-        Dim x = (New iniConnString).ReadValue("")
+        Dim strConn As String = (New iniConnString).ReadValue("")
         Dim oConnDia As New SQL_Connection_Dialog
 
         ' An empty stored value takes the new-connection branch.
-        If x.ToString <> "" Then
-            cn.ConnectionString = x
+        If strConn <> "" Then
+            cn.ConnectionString = strConn
             Dim oCn As Object = cn
 
             Try
-                ' When the dialog is cancelled, x keeps the old string and it is written back
-                ' unchanged.
+                ' When the dialog is cancelled, strConn keeps the old string and it is written
+                ' back unchanged.
                 If DataLink.PromptEdit(oCn) = True Then
-                    x = cn.ConnectionString
+                    strConn = cn.ConnectionString
                 End If
             Catch ex As System.Exception
                 ' On failure an empty string is saved, so the next click opens a new connection
                 ' dialog instead.
-                x = ("")
+                strConn = ""
             End Try
 
             Dim ini As New iniConnString
-            ini.WriteValue(x, "")
+            ini.WriteValue(strConn, "")
         Else
             cn = DataLink.PromptNew
             ' A cancelled dialog gives no connection, and nothing is saved.
@@ -61,10 +60,8 @@ Public Class ReinventMenu
 
             strConn = cn.ConnectionString
 
-            x = (strConn)
-
             Dim ini As New iniConnString
-            ini.WriteValue(x, "")
+            ini.WriteValue(strConn, "")
         End If
     End Sub
 
@@ -73,10 +70,9 @@ Public Class ReinventMenu
         frmQuery.ShowDialog()
 
         ' Only an OK result continues to the export.
-        If Not (frmQuery.DialogResult <> Windows.Forms.DialogResult.OK) Then
+        If frmQuery.DialogResult = Windows.Forms.DialogResult.OK Then
             If MsgBox("Wilt u het resultaat op het huidige werkblad exporteren?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Exporteren resultaat") = MsgBoxResult.Yes Then
-                Dim result As New DataTable
-                result = frmQuery.Get_ResultData
+                Dim result As DataTable = frmQuery.Get_ResultData
 
                 ' Get the running Excel's Application object.
                 Dim oXL As Excel.Application

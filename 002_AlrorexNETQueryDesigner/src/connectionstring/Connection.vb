@@ -14,7 +14,7 @@ Public Class Connection
     Private m_username As String
     Private m_password As String
     Private m_secu As Enums.TrueFalse
-    Private m_iConn As New IConnection
+    Private m_iConn As IConnection
     Private m_params As List(Of Parameters.Parameter)
     Private m_connection As New OleDbConnection
     Private m_connectionProvider As SqlConnectionStringBuilder
